@@ -14,7 +14,7 @@ Public Class Database
         Dim str As String = "server={0};userid={1};password={2};database={3};pooling=false;Connect Timeout={4}; pooling='true'; Max Pool Size=400;charset=utf8;"
         ' Fills the placeholders in order: host, user, password, database name and connect timeout
         ' in seconds.
-        str = String.Format(str, Globais.tcpPath, "app_user", Globais.passWord, Globais.tcpName, timeout)
+        str = String.Format(str, Globais.tcpPath, Globais.userName, Globais.passWord, Globais.tcpName, timeout)
         rtn = New MySqlConnection(str)
         Try
             rtn.Open()

@@ -377,7 +377,7 @@ Public Class nCatalogo
     Private Sub ToolStripComboBoxGrupo_KeyUp(sender As Object, e As KeyEventArgs) Handles ToolStripComboBoxGrupo.KeyUp
         If e.KeyCode = Keys.Enter And Me.ToolStripComboBoxGrupo.SelectedIndex > -1 Then
             Dim ccod As Object
-            ccod = aGrupo.Item(Me.ToolStripComboBoxGrupo.SelectedIndex).PCOD
+            ccod = aGrupo.Item(Me.ToolStripComboBoxGrupo.SelectedIndex).ProductCode
             If ccod <> "Todos" Then
                 ' Selects the first list item whose text contains the group's first product code.
                 ' Item text is "code - description", so the search also hits a description that
