@@ -13,8 +13,8 @@ if ! mysqladmin ping --silent >/dev/null 2>&1; then
 fi
 mysql < "$here/src/catalogo.sql"
 
+mkdir -p "$pedidos/new" "$pedidos/cur" "$pedidos/tmp"
 if ! (exec 3<>/dev/tcp/127.0.0.1/2525) 2>/dev/null; then
-  mkdir -p "$pedidos"
   nohup /usr/bin/python3 -m aiosmtpd -n -l 127.0.0.1:2525 -c aiosmtpd.handlers.Mailbox "$pedidos" >/dev/null 2>&1 &
   for i in $(seq 30); do (exec 3<>/dev/tcp/127.0.0.1/2525) 2>/dev/null && break; sleep 1; done
 fi

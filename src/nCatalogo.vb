@@ -223,7 +223,7 @@ Public Class nCatalogo
         Dim btFowr As Label
         Dim lbFoto As Label
         ' Clenin All controls.
-        For Each c As Control In FotoProduto.Controls
+        For Each c As Control In FotoProduto.Controls.Cast(Of Control).ToArray()
             If TypeOf (c) Is Label Or TypeOf (c) Is Button Then
                 c.Dispose()
             End If
