@@ -121,8 +121,9 @@ Public Class CatalogoTests
             Sub()
                 Dim catalogo = Abrir("lancar@teste.example")
                 Selecionar(catalogo, "2001")
-                catalogo.QtdeProduto.Value = 30
-                Tecla(catalogo, "QtdeProduto_KeyUp", Keys.Enter)
+                Dim caixa = catalogo.QtdeProduto.Controls.OfType(Of TextBox).Single()
+                caixa.Text = "30"
+                Chamar(caixa, "OnKeyDown", New KeyEventArgs(Keys.Enter))
                 Assert.Equal("Total Itens: 001", catalogo.btCestinha.Text)
                 Assert.True(catalogo.btnEmail.Enabled)
                 Assert.Equal("2001|RL|30|1|00000000000|0.00", Sql(
@@ -132,7 +133,7 @@ Public Class CatalogoTests
                 Dim anonimo = Abrir("")
                 Selecionar(anonimo, "2001")
                 Responder("OK")
-                Tecla(anonimo, "QtdeProduto_KeyUp", Keys.Enter)
+                Chamar(anonimo.QtdeProduto.Controls.OfType(Of TextBox).Single(), "OnKeyDown", New KeyEventArgs(Keys.Enter))
                 Assert.Equal("Você precisa se identificar primeiro.", Mensagens.Single())
                 Assert.Equal(0L, Sql("SELECT count(*) FROM cadvendas WHERE cliente = ''"))
             End Sub)

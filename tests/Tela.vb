@@ -37,6 +37,11 @@ Module Tela
         Dim fio As New Thread(
             Sub()
                 SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext)
+                ' libgdiplus sets its fonts up on first use, and not safely from two threads at
+                ' once; the list's loader draws from its own thread, so that happens here first.
+                Using fonte As New Font("Arial", 10), imagem As New Bitmap(8, 8), g = Graphics.FromImage(imagem)
+                    g.DrawString("A", fonte, Brushes.Black, 0, 0)
+                End Using
                 For Each teste In _testes.GetConsumingEnumerable()
                     teste()
                 Next
