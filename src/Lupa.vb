@@ -16,16 +16,20 @@ Public Class Lupa
 
     ''' <summary>
     ''' Copies the area around the pointer, Imagem's size divided by the enlargement, and lets
-    ''' Imagem stretch it. The window stays beside that area, so it never shows itself.
+    ''' Imagem stretch it. The area stays on the screen, and the window beside it, so that it never
+    ''' shows itself.
     ''' </summary>
     Private Sub Relogio_Tick(sender As Object, e As EventArgs) Handles Relogio.Tick
         Dim ponteiro As Point = Cursor.Position
+        Dim tela As Rectangle = Screen.FromPoint(ponteiro).Bounds
         Dim area As New Size(Imagem.Width \ _zoom, Imagem.Height \ _zoom)
-        Location = New Point(ponteiro.X + area.Width \ 2 + 16, ponteiro.Y + area.Height \ 2 + 16)
+        Dim origem As New Point(Math.Max(tela.Left, Math.Min(ponteiro.X - area.Width \ 2, tela.Right - area.Width)),
+                                Math.Max(tela.Top, Math.Min(ponteiro.Y - area.Height \ 2, tela.Bottom - area.Height)))
+        Location = New Point(origem.X + area.Width + 16, origem.Y + area.Height + 16)
 
         Dim copia As New Bitmap(area.Width, area.Height)
         Using g As Graphics = Graphics.FromImage(copia)
-            g.CopyFromScreen(ponteiro.X - area.Width \ 2, ponteiro.Y - area.Height \ 2, 0, 0, area)
+            g.CopyFromScreen(origem, Point.Empty, area)
         End Using
         Dim anterior As Image = Imagem.Image
         Imagem.Image = copia

@@ -202,6 +202,7 @@ Public Class CatalogoTests
                 catalogo.X150ToolStripMenuItem.PerformClick()
                 Esperar(Function() Not catalogo.bWorker.IsBusy AndAlso catalogo.infoStatus.Text = "")
                 Assert.Equal(6, catalogo.ImageListView1.Items.Count())
+                Assert.Single(catalogo.ImageListView1.Columns.GetDisplayedColumns())
                 Assert.Equal(New Size(150, 150), catalogo.ImageListView1.ThumbnailSize)
                 Assert.Equal(New Size(150, 150), catalogo.ImageListView1.Items.First(Function(i) i.Text.StartsWith("2002")).ThumbnailImage.Size)
             End Sub)

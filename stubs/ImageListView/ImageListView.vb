@@ -132,9 +132,14 @@ End Class
 Public Class ImageListViewColumnCollection
     Private ReadOnly _colunas As New List(Of ImageListView.ImageListViewColumnHeader)
 
+    ''' <summary>
+    ''' One column for each type: adding a type that is there already changes nothing.
+    ''' </summary>
     Public Sub Add(type As ColumnType)
         SyncLock _colunas
-            _colunas.Add(New ImageListView.ImageListViewColumnHeader With {.Type = type})
+            If Not _colunas.Any(Function(coluna) coluna.Type = type) Then
+                _colunas.Add(New ImageListView.ImageListViewColumnHeader With {.Type = type})
+            End If
         End SyncLock
     End Sub
 
