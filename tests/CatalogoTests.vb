@@ -43,6 +43,7 @@ Public Class CatalogoTests
                 Selecionar(catalogo, "1001")
                 Assert.Equal("1001", catalogo.CodigoProduto.Text)
                 Assert.Equal("1001 - PARAFUSO SEXTAVADO 1/4 ZINCADO", catalogo.DescricaoProduto.Text)
+                Assert.True(catalogo.DescricaoProduto.Width > 200)
                 Assert.Equal("ROSCA INTEIRA, AÇO CARBONO", catalogo.ObsProduto.Text)
                 Assert.Equal("12/144", catalogo.BotaoProduto.Text)
                 Assert.Equal(Vermelho, Centro(catalogo.FotoProduto.Image))
