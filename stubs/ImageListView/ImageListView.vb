@@ -274,8 +274,9 @@ Public Class ImageListView
 
     Private Sub AjustarRolagem()
         Dim colunas = ColunasPorLinha()
-        Dim altura = (Items.Count + colunas - 1) \ colunas * TamanhoCelula().Height
-        _rolagem.SmallChange = TamanhoCelula().Height
+        Dim linha = TamanhoCelula().Height
+        Dim altura = (Items.Count + colunas - 1) \ colunas * linha
+        _rolagem.SmallChange = linha
         _rolagem.LargeChange = Math.Max(1, ClientSize.Height)
         _rolagem.Maximum = Math.Max(0, altura - 1)
         _rolagem.Enabled = altura > ClientSize.Height
