@@ -200,8 +200,7 @@ Public Class CatalogoTests
         NaTela(
             Sub()
                 Dim catalogo = Abrir("miniatura@teste.example")
-                catalogo.X150ToolStripMenuItem.PerformClick()
-                Esperar(Function() Not catalogo.bWorker.IsBusy AndAlso catalogo.infoStatus.Text = "")
+                Carregar(catalogo, AddressOf catalogo.X150ToolStripMenuItem.PerformClick)
                 Assert.Equal(6, catalogo.ImageListView1.Items.Count())
                 Assert.Single(catalogo.ImageListView1.Columns.GetDisplayedColumns())
                 Assert.Equal(New Size(150, 150), catalogo.ImageListView1.ThumbnailSize)

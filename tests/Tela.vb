@@ -1,4 +1,5 @@
 Imports System.Collections.Concurrent
+Imports System.ComponentModel
 Imports System.Configuration
 Imports System.Reflection
 Imports System.Runtime.ExceptionServices
@@ -126,10 +127,25 @@ Module Tela
     ''' </summary>
     Public Function Abrir(email As String, Optional nome As String = "Cliente Teste", Optional copia As String = "") As nCatalogo
         Dim catalogo = NovoCatalogo({nome, email, copia})
-        catalogo.Show()
-        Esperar(Function() Not catalogo.bWorker.IsBusy AndAlso catalogo.infoStatus.Text = "")
+        Carregar(catalogo, AddressOf catalogo.Show)
         Return catalogo
     End Function
+
+    ''' <summary>
+    ''' Starts the list's loading and waits for it. The loader measures and draws from its own
+    ''' thread, which Mono's libgdiplus does not always survive beside the UI thread's painting, so
+    ''' no message is handled until its DoWork has run.
+    ''' </summary>
+    Public Sub Carregar(catalogo As nCatalogo, inicio As Action)
+        Using carregada As New ManualResetEventSlim
+            Dim sinal As DoWorkEventHandler = Sub() carregada.Set()
+            AddHandler catalogo.bWorker.DoWork, sinal
+            inicio()
+            If Not carregada.Wait(TimeSpan.FromSeconds(30)) Then Throw New TimeoutException("Carregar")
+            RemoveHandler catalogo.bWorker.DoWork, sinal
+        End Using
+        Esperar(Function() Not catalogo.bWorker.IsBusy AndAlso catalogo.infoStatus.Text = "")
+    End Sub
 
     Public Sub Esperar(condicao As Func(Of Boolean))
         Dim limite = Now.AddSeconds(30)
