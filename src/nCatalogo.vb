@@ -748,8 +748,17 @@ Public Class nCatalogo
     End Sub
 
 
-    ' Apénsas Carrega os dados de Fotos
+    ''' <summary>
+    ''' The loading sets controls and calls DoEvents. From the worker's thread that has Mono's X11
+    ''' driver read X events there while the UI thread makes its windows, which libX11 does not
+    ''' survive: it runs on the UI thread, where its DoEvents keeps the window answering.
+    ''' </summary>
     Private Sub bWorker_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles bWorker.DoWork
+        Invoke(New MethodInvoker(AddressOf CarregarProdutos))
+    End Sub
+
+    ' Apénsas Carrega os dados de Fotos
+    Private Sub CarregarProdutos()
         Me.infoStatus.Text = "AGUARDE UM MOMENTO. ACESSANDO INFORMAÇÕES..."
         Me.infoStatus.ForeColor = Color.Red
         btCestinha.Text = "Total Itens: " & Strings.Format(_totitens, "000")

@@ -1,5 +1,4 @@
 Imports System.Collections.Concurrent
-Imports System.ComponentModel
 Imports System.Configuration
 Imports System.Reflection
 Imports System.Runtime.ExceptionServices
@@ -26,58 +25,77 @@ Module Tela
     ''' </summary>
     Public ReadOnly Mensagens As New List(Of String)
 
-    Private ReadOnly _testes As New BlockingCollection(Of Action)
-
     ''' <summary>
-    ''' One UI thread serves every test: Mono's WindowsFormsSynchronizationContext posts to the
-    ''' thread that first made one.
+    ''' The tests for the UI thread. One thread serves them all, until a test hangs it: the next
+    ''' tests then get a new one.
     ''' </summary>
-    Private ReadOnly _fio As Thread = IniciarFio()
+    Private _testes As BlockingCollection(Of Action) = IniciarFio()
 
-    Private Function IniciarFio() As Thread
+    Private Function IniciarFio() As BlockingCollection(Of Action)
+        Dim testes As New BlockingCollection(Of Action)
         Dim fio As New Thread(
             Sub()
-                SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext)
-                ' libgdiplus sets its fonts up on first use, and not safely from two threads at
-                ' once; the list's loader draws from its own thread, so that happens here first.
-                Using fonte As New Font("Arial", 10), imagem As New Bitmap(8, 8), g = Graphics.FromImage(imagem)
-                    g.DrawString("A", fonte, Brushes.Black, 0, 0)
-                End Using
-                For Each teste In _testes.GetConsumingEnumerable()
+                ' Mono's WindowsFormsSynchronizationContext posts to the first thread that made one,
+                ' and every new control puts one in place: each UI thread keeps a context of its own.
+                WindowsFormsSynchronizationContext.AutoInstall = False
+                SynchronizationContext.SetSynchronizationContext(New Contexto)
+                For Each teste In testes.GetConsumingEnumerable()
                     teste()
                 Next
             End Sub) With {.IsBackground = True}
         fio.SetApartmentState(ApartmentState.STA)
         fio.Start()
-        Return fio
+        Return testes
     End Function
 
+    ''' <summary>
+    ''' Posts to the UI thread that made it.
+    ''' </summary>
+    Private Class Contexto
+        Inherits SynchronizationContext
+
+        Private ReadOnly _controle As New Control
+
+        Public Sub New()
+            _controle.CreateControl()
+        End Sub
+
+        Public Overrides Sub Post(d As SendOrPostCallback, state As Object)
+            _controle.BeginInvoke(d, New Object() {state})
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' Runs the test on the UI thread. A test that hangs it fails, and the thread is left behind.
+    ''' </summary>
     Public Sub NaTela(teste As Action)
         Dim erro As Exception = Nothing
-        Using fim As New ManualResetEventSlim
-            _testes.Add(
-                Sub()
-                    _fila.Clear()
-                    Mensagens.Clear()
-                    _erro = Nothing
-                    Using relogio As New System.Windows.Forms.Timer With {.Interval = 50}
-                        AddHandler relogio.Tick, AddressOf Vigiar
-                        relogio.Start()
-                        Try
-                            teste()
-                            If _erro IsNot Nothing Then Throw _erro
-                            Assert.True(_fila.Count = 0, "A dialog that the test expected did not open.")
-                        Catch ex As Exception
-                            erro = If(_erro, If(TypeOf ex Is TargetInvocationException, ex.InnerException, ex))
-                        End Try
-                    End Using
-                    For Each aberto In Application.OpenForms.Cast(Of Form).ToArray()
-                        aberto.Dispose()
-                    Next
-                    fim.Set()
-                End Sub)
-            If Not fim.Wait(TimeSpan.FromMinutes(2)) Then Throw New TimeoutException("The test's UI thread hangs.")
-        End Using
+        Dim fim As New ManualResetEventSlim
+        _testes.Add(
+            Sub()
+                _fila.Clear()
+                Mensagens.Clear()
+                _erro = Nothing
+                Using relogio As New System.Windows.Forms.Timer With {.Interval = 50}
+                    AddHandler relogio.Tick, AddressOf Vigiar
+                    relogio.Start()
+                    Try
+                        teste()
+                        If _erro IsNot Nothing Then Throw _erro
+                        Assert.True(_fila.Count = 0, "A dialog that the test expected did not open.")
+                    Catch ex As Exception
+                        erro = If(_erro, If(TypeOf ex Is TargetInvocationException, ex.InnerException, ex))
+                    End Try
+                End Using
+                For Each aberto In Application.OpenForms.Cast(Of Form).Where(Function(f) Not f.InvokeRequired).ToArray()
+                    aberto.Dispose()
+                Next
+                fim.Set()
+            End Sub)
+        If Not fim.Wait(TimeSpan.FromMinutes(2)) Then
+            _testes = IniciarFio()
+            Throw New TimeoutException("The test's UI thread hangs; the next tests run on a new one.")
+        End If
         If erro IsNot Nothing Then ExceptionDispatchInfo.Capture(erro).Throw()
     End Sub
 
@@ -108,7 +126,7 @@ Module Tela
     ''' are answered too.
     ''' </summary>
     Private Sub Vigiar(sender As Object, e As EventArgs)
-        Dim topo = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible)
+        Dim topo = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso Not f.InvokeRequired)
         If topo Is Nothing OrElse _fila.Count = 0 OrElse Not _fila.Peek().Item1(topo) Then Return
         Dim acao = _fila.Dequeue().Item2
         topo.BeginInvoke(New MethodInvoker(
@@ -132,18 +150,10 @@ Module Tela
     End Function
 
     ''' <summary>
-    ''' Starts the list's loading and waits for it. The loader measures and draws from its own
-    ''' thread, which Mono's libgdiplus does not always survive beside the UI thread's painting, so
-    ''' no message is handled until its DoWork has run.
+    ''' Starts the list's loading and waits until it has ended.
     ''' </summary>
     Public Sub Carregar(catalogo As nCatalogo, inicio As Action)
-        Using carregada As New ManualResetEventSlim
-            Dim sinal As DoWorkEventHandler = Sub() carregada.Set()
-            AddHandler catalogo.bWorker.DoWork, sinal
-            inicio()
-            If Not carregada.Wait(TimeSpan.FromSeconds(30)) Then Throw New TimeoutException("Carregar")
-            RemoveHandler catalogo.bWorker.DoWork, sinal
-        End Using
+        inicio()
         Esperar(Function() Not catalogo.bWorker.IsBusy AndAlso catalogo.infoStatus.Text = "")
     End Sub
 
