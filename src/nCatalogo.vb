@@ -721,14 +721,25 @@ Public Class nCatalogo
     End Sub
 
     Private Sub site_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles site.LinkClicked
-        ' Opens the address with the shell's default handler, normally the browser.
-        System.Diagnostics.Process.Start(e.Link.LinkData.ToString)
+        AbrirLink(e.Link.LinkData.ToString)
     End Sub
     Private Sub face_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles face.LinkClicked
-        System.Diagnostics.Process.Start(e.Link.LinkData.ToString)
+        AbrirLink(e.Link.LinkData.ToString)
     End Sub
     Private Sub insta_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles insta.LinkClicked
-        System.Diagnostics.Process.Start(e.Link.LinkData.ToString)
+        AbrirLink(e.Link.LinkData.ToString)
+    End Sub
+
+    ''' <summary>
+    ''' Opens the address with the shell's default handler, normally the browser. Where the shell
+    ''' opens no addresses (Mono), the desktop's handler, xdg-open, opens it.
+    ''' </summary>
+    Private Sub AbrirLink(endereco As String)
+        Try
+            System.Diagnostics.Process.Start(endereco)
+        Catch ex As Win32Exception
+            System.Diagnostics.Process.Start("xdg-open", endereco)
+        End Try
     End Sub
 
     Private Sub nCatalogo_Closing(sender As Object, e As CancelEventArgs) Handles MyBase.Closing

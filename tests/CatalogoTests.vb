@@ -233,6 +233,31 @@ Public Class CatalogoTests
     End Sub
 
     <Fact>
+    Public Sub Os_links_abrem_cada_um_o_seu_endereco()
+        Dim pasta = IO.Path.Combine(IO.Path.GetTempPath(), "netcatalogo-links")
+        IO.Directory.CreateDirectory(pasta)
+        Dim abertos = IO.Path.Combine(pasta, "abertos.txt")
+        Dim navegador = IO.Path.Combine(pasta, "navegador.sh")
+        IO.File.WriteAllText(navegador, "#!/bin/sh" & vbLf & "echo ""$1"" >> " & abertos & vbLf)
+        IO.File.Delete(abertos)
+        Shell("chmod +x " & navegador, AppWinStyle.Hide, True)
+        Environment.SetEnvironmentVariable("BROWSER", navegador)
+        Cesta("links@teste.example")
+        NaTela(
+            Sub()
+                Dim catalogo = Abrir("links@teste.example")
+                Dim enderecos As New List(Of String)
+                For Each link In {catalogo.site, catalogo.face, catalogo.insta}
+                    Chamar(link, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(link.Links(0)))
+                    enderecos.Add(link.Text)
+                    Esperar(Function() IO.File.Exists(abertos) AndAlso IO.File.ReadAllLines(abertos).Length = enderecos.Count)
+                Next
+                Assert.Equal(enderecos, IO.File.ReadAllLines(abertos))
+                Assert.True(catalogo.Visible)
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Enviar_manda_o_pedido_grava_o_cliente_e_recusa_sem_nome_ou_email()
         Dim email = "envio@teste.example", copia = "copia.envio@teste.example"
         Cesta(email, {"1001", 24, 0}, {"2001", 10, 0})
