@@ -416,9 +416,10 @@ Public Class nCatalogo
 
     ''' <summary>
     ''' The navigation labels are shown only while the pointer is over the photo. Leaving hides and
-    ''' disables them again.
+    ''' disables them again; moving onto one of them, which also raises MouseLeave, does not.
     ''' </summary>
     Private Sub FotoProduto_MouseLeave(sender As Object, e As EventArgs) Handles FotoProduto.MouseLeave
+        If FotoProduto.ClientRectangle.Contains(FotoProduto.PointToClient(Cursor.Position)) Then Return
         For Each c As Control In FotoProduto.Controls
             If TypeOf (c) Is Label Then
                 c.Visible = False

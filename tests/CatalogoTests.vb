@@ -79,6 +79,15 @@ Public Class CatalogoTests
                 Chamar(seta("btBack"), "OnClick", EventArgs.Empty)
                 Assert.Equal("1/5", seta("lbFoto").Text)
                 Assert.Equal(Vermelho, Centro(catalogo.FotoProduto.Image))
+
+                ' Moving onto an arrow raises the photo's MouseLeave; only leaving the photo hides them.
+                Chamar(catalogo, "FotoProduto_MouseEnter", catalogo.FotoProduto, EventArgs.Empty)
+                Cursor.Position = catalogo.FotoProduto.PointToScreen(New Point(68, 17))
+                Chamar(catalogo, "FotoProduto_MouseLeave", catalogo.FotoProduto, EventArgs.Empty)
+                Assert.True(seta("btFowr").Visible AndAlso seta("btFowr").Enabled)
+                Cursor.Position = catalogo.FotoProduto.PointToScreen(New Point(-10, 17))
+                Chamar(catalogo, "FotoProduto_MouseLeave", catalogo.FotoProduto, EventArgs.Empty)
+                Assert.False(seta("btFowr").Visible OrElse seta("btFowr").Enabled)
             End Sub)
     End Sub
 
