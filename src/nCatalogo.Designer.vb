@@ -601,6 +601,7 @@ Partial Class nCatalogo
         '
         'btCestinha
         '
+        Me.btCestinha.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btCestinha.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.btCestinha.Image = CType(resources.GetObject("btCestinha.Image"), System.Drawing.Image)
         Me.btCestinha.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft

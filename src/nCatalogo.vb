@@ -84,6 +84,14 @@ Public Class nCatalogo
         btnEmail.Enabled = _totitens > 0
         btnApagarPedido.Enabled = _totitens > 0
 
+        ' Mono sizes the text boxes of the tool strips by their text alone; each keeps the width that
+        ' the designer gives it.
+        cliNome.TextBox.MinimumSize = New Size(250, 0)
+        cliNome.TextBox.MaximumSize = cliNome.TextBox.MinimumSize
+        cliEmail.TextBox.MinimumSize = New Size(300, 0)
+        cliEmail.TextBox.MaximumSize = cliEmail.TextBox.MinimumSize
+        Busca.TextBox.MinimumSize = New Size(270, 0)
+        Busca.TextBox.MaximumSize = Busca.TextBox.MinimumSize
         cliNome.Text = _user
         cliNome.ReadOnly = True
         cliEmail.Text = _email

@@ -23,6 +23,9 @@ Public Class CatalogoTests
                 Assert.Equal("Ana Inicio", catalogo.cliNome.Text)
                 Assert.True(catalogo.cliNome.ReadOnly AndAlso catalogo.cliEmail.ReadOnly)
                 Assert.Equal("inicio@teste.example", catalogo.cliEmail.Text)
+                Assert.Equal({250, 300}, {catalogo.cliNome.TextBox.Width, catalogo.cliEmail.TextBox.Width})
+                Assert.True(catalogo.cliEmail.TextBox.Right <= catalogo.btnEmail.Bounds.Left)
+                Assert.True(catalogo.btCestinha.Right <= catalogo.Panel4.ClientSize.Width)
                 Assert.Equal({"2001 - FITA ISOLANTE 20M", "2002 - TOMADA 2P+T 10A", "1003 - DOBRADICA 3 POL ZINCADA",
                               "1001 - PARAFUSO SEXTAVADO 1/4 ZINCADO", "1002 - PREGO 17X21 ZINCADO COM CABECA", "3001 - TINTA ACRILICA BRANCA 18L"},
                              catalogo.ImageListView1.Items.Select(Function(i) i.Text))
