@@ -157,7 +157,9 @@ Public Class nCatalogo
             Call Me.lerPhoto(1)
             FotoProdutoControles()
 
+            Dim fonteAnterior As Font = Me.CodigoProduto.Font
             Me.CodigoProduto.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+            fonteAnterior.Dispose()
             Me.CodigoProduto.TabIndex = 4
             Me.CodigoProduto.Text = Me.ImageListView1.SelectedItems.Item(0).VirtualItemKey
             Me.CodigoProduto.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
@@ -233,6 +235,7 @@ Public Class nCatalogo
         ' Clenin All controls.
         For Each c As Control In FotoProduto.Controls.Cast(Of Control).ToArray()
             If TypeOf (c) Is Label Or TypeOf (c) Is Button Then
+                c.Font.Dispose()
                 c.Dispose()
             End If
         Next
@@ -529,6 +532,9 @@ Public Class nCatalogo
                     Dim font As New Font("Arial", 10)
                     Dim brush As SolidBrush = New SolidBrush(Color.Red)
                     g.DrawString("BLISTER", font, brush, 10, 10)
+                    ' libgdiplus does not survive a font finalized beside the UI thread's drawing.
+                    g.Dispose()
+                    font.Dispose()
                 End If
                 With Me.FotoProduto
                     .Image = bitmap
@@ -862,6 +868,9 @@ Public Class nCatalogo
                     Dim font As New Font("Arial", 10)
                     Dim brush As SolidBrush = New SolidBrush(Color.Red)
                     g.DrawString("BLISTER", font, brush, 10, 10)
+                    ' libgdiplus does not survive a font finalized beside the UI thread's drawing.
+                    g.Dispose()
+                    font.Dispose()
                 End If
 
                 ' The key is p_cod, and later code reads it back as VirtualItemKey to query

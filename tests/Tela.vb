@@ -73,6 +73,10 @@ Module Tela
         Dim fim As New ManualResetEventSlim
         _testes.Add(
             Sub()
+                ' The fonts of the forms that earlier tests left are finalized while the UI thread waits:
+                ' libgdiplus does not survive a font finalized beside the UI thread's drawing.
+                GC.Collect()
+                GC.WaitForPendingFinalizers()
                 _fila.Clear()
                 Mensagens.Clear()
                 _erro = Nothing
