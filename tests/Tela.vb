@@ -31,17 +31,26 @@ Module Tela
     ''' </summary>
     Private _testes As BlockingCollection(Of Action) = IniciarFio()
 
+    ''' <summary>
+    ''' What ended the UI thread, such as Windows Forms finding no display.
+    ''' </summary>
+    Private _queda As Exception
+
     Private Function IniciarFio() As BlockingCollection(Of Action)
         Dim testes As New BlockingCollection(Of Action)
         Dim fio As New Thread(
             Sub()
-                ' Mono's WindowsFormsSynchronizationContext posts to the first thread that made one,
-                ' and every new control puts one in place: each UI thread keeps a context of its own.
-                WindowsFormsSynchronizationContext.AutoInstall = False
-                SynchronizationContext.SetSynchronizationContext(New Contexto)
-                For Each teste In testes.GetConsumingEnumerable()
-                    teste()
-                Next
+                Try
+                    ' Mono's WindowsFormsSynchronizationContext posts to the first thread that made
+                    ' one, and every new control puts one in place: each UI thread keeps its own.
+                    WindowsFormsSynchronizationContext.AutoInstall = False
+                    SynchronizationContext.SetSynchronizationContext(New Contexto)
+                    For Each teste In testes.GetConsumingEnumerable()
+                        teste()
+                    Next
+                Catch ex As Exception
+                    _queda = ex
+                End Try
             End Sub) With {.IsBackground = True}
         fio.SetApartmentState(ApartmentState.STA)
         fio.Start()
@@ -96,10 +105,15 @@ Module Tela
                 Next
                 fim.Set()
             End Sub)
-        If Not fim.Wait(TimeSpan.FromMinutes(2)) Then
+        Dim limite = Now.AddMinutes(2)
+        Do Until fim.Wait(100)
+            Dim queda = _queda
+            If queda Is Nothing AndAlso Now < limite Then Continue Do
+            _queda = Nothing
             _testes = IniciarFio()
+            If queda IsNot Nothing Then Throw New InvalidOperationException("The UI thread ended.", queda)
             Throw New TimeoutException("The test's UI thread hangs; the next tests run on a new one.")
-        End If
+        Loop
         If erro IsNot Nothing Then ExceptionDispatchInfo.Capture(erro).Throw()
     End Sub
 
