@@ -77,7 +77,7 @@ Public Class ImageListViewItem
 End Class
 
 ''' <summary>
-''' The list's items. BackgroundWorker threads add and clear them, so every access is locked and
+''' The list's items. Any thread may add and clear them, so every access is locked and
 ''' enumeration runs over a copy.
 ''' </summary>
 Public Class ImageListViewItemCollection
