@@ -293,7 +293,8 @@ Public Class Cestinha
 
     ''' <summary>
     ''' Quantities must respect the product's multiple. When tpunit is 3 the multiple comes from
-    ''' column 7, and when it is 4 it comes from column 8. Any other tpunit skips the check.
+    ''' column 7, and when it is 4 it comes from column 8. Any other tpunit, or a multiple of 0,
+    ''' skips the check. A quantity that is not a whole number is rejected.
     ''' Example: multiple 12, typed 30 gives 30 Mod 12 = 6 and is rejected; 36 is accepted.
     ''' </summary>
     Private Sub DataGridViewProdutos_CellValidating(sender As Object, e As DataGridViewCellValidatingEventArgs) Handles DataGridViewProdutos.CellValidating
@@ -302,24 +303,28 @@ Public Class Cestinha
         If e.ColumnIndex = 3 Then
 
             Dim multiploTipo = Convert.ToInt32(DataGridViewProdutos.Rows(DataGridViewProdutos.CurrentRow.Index).Cells(6).Value)
-            ' RemoveSimbolos keeps only digit characters, so "CX12" becomes 12.
-            Dim vrMultiploCaixas = Convert.ToInt32(RemoveSimbolos(DataGridViewProdutos.Rows(DataGridViewProdutos.CurrentRow.Index).Cells(7).Value))
-            Dim vrMultiploUnidades = Convert.ToInt32(RemoveSimbolos(DataGridViewProdutos.Rows(DataGridViewProdutos.CurrentRow.Index).Cells(8).Value))
+            ' RemoveSimbolos keeps only digit characters, so "CX12" becomes 12 and "CX" 0.
+            Dim vrMultiploCaixas = CInt(Val(RemoveSimbolos(DataGridViewProdutos.Rows(DataGridViewProdutos.CurrentRow.Index).Cells(7).Value)))
+            Dim vrMultiploUnidades = CInt(Val(RemoveSimbolos(DataGridViewProdutos.Rows(DataGridViewProdutos.CurrentRow.Index).Cells(8).Value)))
             'the entered string is assigned to q
-            Dim q As Integer = Convert.ToInt32(e.FormattedValue)
+            Dim q As Integer
+            If Not Integer.TryParse(Convert.ToString(e.FormattedValue), q) Then
+                e.Cancel = True
+                Exit Sub
+            End If
             ' During validation the cell Value still holds the committed quantity, so this is the
             ' pre-edit value.
             Dim oldQtde As Integer = Convert.ToInt32(DataGridViewProdutos.Rows(DataGridViewProdutos.CurrentRow.Index).Cells(3).Value)
 
 
             If multiploTipo = 3 Then
-                If q Mod vrMultiploCaixas <> 0 Then
+                If vrMultiploCaixas <> 0 AndAlso q Mod vrMultiploCaixas <> 0 Then
                     MsgBox("Quantidade deve ser multiplo de " & Str(vrMultiploCaixas), MsgBoxStyle.Critical, "Atenção")
                     e.Cancel = True
                     Exit Sub
                 End If
             ElseIf multiploTipo = 4 Then
-                If q Mod vrMultiploUnidades <> 0 Then
+                If vrMultiploUnidades <> 0 AndAlso q Mod vrMultiploUnidades <> 0 Then
                     MsgBox("Quantidade deve ser multiplo de " & Str(vrMultiploUnidades), MsgBoxStyle.Critical, "Atenção")
                     e.Cancel = True
                     Exit Sub

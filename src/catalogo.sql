@@ -17,8 +17,8 @@ CREATE TABLE IF NOT EXISTS cadprod (
   p_desc VARCHAR(120) NOT NULL,
   p_tipo VARCHAR(40),
   p_obs VARCHAR(255),
-  p_complemento INT,
-  p_caixa INT,
+  p_complemento VARCHAR(20),
+  p_caixa VARCHAR(20),
   p_unidade VARCHAR(5),
   p_blister TINYINT(1) NOT NULL DEFAULT 0,
   foto BLOB, foto2 BLOB, foto3 BLOB, foto4 BLOB, foto5 BLOB

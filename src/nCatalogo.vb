@@ -390,10 +390,9 @@ Public Class nCatalogo
             Dim ccod As Object
             ccod = aGrupo.Item(Me.ToolStripComboBoxGrupo.SelectedIndex).ProductCode
             If ccod <> "Todos" Then
-                ' Selects the first list item whose text contains the group's first product code.
-                ' Item text is "code - description", so the search also hits a description that
-                ' happens to contain the code.
-                Dim rowsB As Manina.Windows.Forms.ImageListViewItem() = Me.ImageListView1.Items.Select(Function(row) row).Where(Function(row) row.Text.Contains(ccod)).ToArray
+                ' Selects the list item whose text, "code - description", starts with the group's
+                ' first product code.
+                Dim rowsB As Manina.Windows.Forms.ImageListViewItem() = Me.ImageListView1.Items.Select(Function(row) row).Where(Function(row) row.Text.StartsWith(ccod & " - ")).ToArray
 
                 If rowsB.Length > 0 Then
                     Dim columna As Manina.Windows.Forms.ImageListViewItem = rowsB(0)
@@ -535,6 +534,7 @@ Public Class nCatalogo
                     ' libgdiplus does not survive a font finalized beside the UI thread's drawing.
                     g.Dispose()
                     font.Dispose()
+                    brush.Dispose()
                 End If
                 With Me.FotoProduto
                     .Image = bitmap
@@ -678,6 +678,7 @@ Public Class nCatalogo
             btCestinha.Text = "Total Itens: " & Strings.Format(_totitens, "000")
         Else
             MsgBox("Erro ao lançar item na cesta!", MsgBoxStyle.Critical, "Erro")
+            Exit Sub
         End If
         Me.CodigoProduto.BackColor = Color.Red
         Me.DescricaoProduto.BackColor = Color.Red
@@ -824,6 +825,7 @@ Public Class nCatalogo
         Me.ImageListView1.CacheMode = Manina.Windows.Forms.CacheMode.OnDemand
         Me.ImageListView1.MultiSelect = False
         Me.ImageListView1.CacheLimit = "15MB"
+        Me.ImageListView1.Columns.Clear()
         Me.ImageListView1.Columns.Add(Manina.Windows.Forms.ColumnType.Name)
         Me.ImageListView1.SuspendLayout()
 
@@ -871,6 +873,7 @@ Public Class nCatalogo
                     ' libgdiplus does not survive a font finalized beside the UI thread's drawing.
                     g.Dispose()
                     font.Dispose()
+                    brush.Dispose()
                 End If
 
                 ' The key is p_cod, and later code reads it back as VirtualItemKey to query
@@ -917,11 +920,11 @@ Public Class nCatalogo
     Private Sub btnApagarPedido_Click(sender As Object, e As EventArgs) Handles btnApagarPedido.Click
         Dim btnSelected As MsgBoxResult
         btnSelected = MsgBox("Tem certeza que quer apagar o pedido?", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, "Atenção")
-        ' Only an explicit Yes deletes, and No is the default button. The delete removes every
-        ' cadvendas row for this e-mail, not only the pending ones.
+        ' Only an explicit Yes deletes, and No is the default button. The delete removes only the
+        ' pending cadvendas rows for this e-mail; finalized orders stay.
         If btnSelected <> MsgBoxResult.No Then
-            Dim query As String = "DELETE FROM cadvendas WHERE cliente = @CLIENTE"
-            dbMain.ExecuteCmd2(query, New Object()() {New String() {"@CLIENTE", _email}}, 900)
+            Dim query As String = "DELETE FROM cadvendas WHERE cliente = @CLIENTE AND notafisc = @NOTAFISC"
+            dbMain.ExecuteCmd2(query, New Object()() {New String() {"@CLIENTE", _email}, New String() {"@NOTAFISC", _npedido}}, 900)
             _totitens = 0
             btCestinha.Text = "Total Itens: " & Strings.Format(_totitens, "000")
             ShowProduto()
@@ -1044,7 +1047,7 @@ Public Class nCatalogo
                 writer.WriteString(dr!p_desc)
                 writer.WriteEndElement()
                 writer.WriteStartElement("Unidade")
-                writer.WriteString(dr!umedida)
+                writer.WriteString("" & dr!umedida)
                 writer.WriteEndElement()
 
                 writer.WriteStartElement("Quantidade")
@@ -1102,7 +1105,7 @@ Public Class nCatalogo
         If _ccopia.Length > 0 Then
             Message.To.Add(_ccopia)
         End If
-        Dim xmlAttachd As Net.Mail.Attachment = New Attachment(XMLFILENAME, "application/octet-stream")
+        Dim xmlAttachd As Net.Mail.Attachment = New Attachment(Application.StartupPath + ("\" + XMLFILENAME), "application/octet-stream")
         Message.Attachments.Add(xmlAttachd)
         Message.Subject = cliNome.Text.Trim & " / " & XMLFILENAME
         Message.Body = "iCatalogoNet - Pedido do Cliente em ANEXO." & vbNewLine & "Cliente: " & cliNome.Text & vbNewLine & "E-Mail: " & email & vbNewLine & Produtos & vbNewLine & vbNewLine & ibox
@@ -1114,6 +1117,10 @@ Public Class nCatalogo
             MsgBox("E-mail comproblemas no envio", MsgBoxStyle.Information, ":(")
             Close()
             Exit Sub
+        Finally
+            ' Releases the attachment's XML file.
+            Message.Dispose()
+            SmtpMail.Dispose()
         End Try
 
         ' The customer is recorded only after a successful send, and only if PesquisaEmail finds
@@ -1143,9 +1150,9 @@ Public Class nCatalogo
             End If
         End If
 
-        ' After a successful send the customer may keep the basket or clear all of its rows.
+        ' After a successful send the customer may keep the basket or clear its pending rows.
         If MsgBox("E-mail enviado com sucesso" & vbNewLine & "Deseja zerar a cestinha?", vbQuestion + vbYesNo, "Atenção") = vbYes Then
-            dbMain.ExecuteCmd2("DELETE FROM cadvendas WHERE cliente = @CLIENTE;", New Object()() {New String() {"@CLIENTE", _email}}, 900)
+            dbMain.ExecuteCmd2("DELETE FROM cadvendas WHERE cliente = @CLIENTE AND notafisc = @NOTAFISC;", New Object()() {New String() {"@CLIENTE", _email}, New String() {"@NOTAFISC", _npedido}}, 900)
             _totitens = 0
             btCestinha.Text = "Total Itens: " & Strings.Format(_totitens, "000")
             btnEmail.Enabled = False
@@ -1171,10 +1178,9 @@ Public Class nCatalogo
         conn = dbMain.OpenDB(100)
         Dim sQuery As String
         Dim dr As MySql.Data.MySqlClient.MySqlDataReader
-        sQuery = "SELECT * FROM usuarios WHERE Lower(email) like @EMAIL LIMIT 1;"
-        ' The address is lower-cased and wrapped in %. Any stored address that contains this one
-        ' counts as found, and % or _ inside an address act as wildcards.
-        dr = dbMain.OpenTable(conn, sQuery, New Object()() {New String() {"@EMAIL", "%" & email.ToLower & "%"}}, 900)
+        sQuery = "SELECT * FROM usuarios WHERE Lower(email) = @EMAIL LIMIT 1;"
+        ' The address is lower-cased, so only the same address in any case counts as found.
+        dr = dbMain.OpenTable(conn, sQuery, New Object()() {New String() {"@EMAIL", email.ToLower}}, 900)
         Dim retorno As Boolean = dr.HasRows
         dr.Close()
         conn.Close()

@@ -154,14 +154,16 @@ Public Class CatalogoTests
 
     <Fact>
     Public Sub A_cestinha_altera_respeitando_o_multiplo_e_exclui()
-        Cesta("cesta@teste.example", {"1001", 12, 3}, {"1002", 100, 4})
+        ' An out-of-line product without complement and with a box text without digits.
+        Sql("REPLACE INTO cadprod (p_cod, p_desc, p_caixa) VALUES ('9001', 'VV LIXA FOLHA 100', 'CX')")
+        Cesta("cesta@teste.example", {"1001", 12, 3}, {"1002", 100, 4}, {"9001", 5, 3})
         NaTela(
             Sub()
                 Dim catalogo = Abrir("cesta@teste.example")
                 Quando(Of Cestinha)(
                     Sub(cesta)
                         Dim grade = cesta.DataGridViewProdutos
-                        Assert.Equal({"1001", "1002"}, grade.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)))
+                        Assert.Equal({"1001", "1002", "9001"}, grade.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)))
                         Dim digitar = Function(linha As Integer, qtde As String) As Boolean
                                           grade.CurrentCell = grade.Rows(linha).Cells(3)
                                           grade.BeginEdit(True)
@@ -176,32 +178,34 @@ Public Class CatalogoTests
                         Assert.False(digitar(1, "150"))
                         grade.CancelEdit()
                         Assert.True(digitar(1, "200"))
+                        Assert.True(digitar(2, "7"))
 
                         grade.CurrentCell = grade.Rows(0).Cells(0)
                         Responder("Yes")
                         Tecla(cesta, "DataGridViewProdutos_KeyUp", Keys.Delete)
-                        Assert.Equal(1, grade.Rows.Count)
+                        Assert.Equal(2, grade.Rows.Count)
                         cesta.Close()
                     End Sub)
                 Chamar(catalogo, "btCestinha_Click", catalogo.btCestinha, EventArgs.Empty)
                 Assert.Equal({"Quantidade deve ser multiplo de  12", "Quantidade deve ser multiplo de  100", "Deseja excluir o produto selecionado?"}, Mensagens)
-                Assert.Equal("Total Itens: 001", catalogo.btCestinha.Text)
-                Assert.Equal("1002|200|300.00", Sql("SELECT group_concat(concat_ws('|', codprod, qtde, total)) FROM cadvendas WHERE cliente = @p0", "cesta@teste.example"))
+                Assert.Equal("Total Itens: 002", catalogo.btCestinha.Text)
+                Assert.Equal("1002|200|300.00,9001|7|10.50", Sql("SELECT group_concat(concat_ws('|', codprod, qtde, total) ORDER BY codprod) FROM cadvendas WHERE cliente = @p0", "cesta@teste.example"))
             End Sub)
     End Sub
 
     <Fact>
     Public Sub Apagar_pedido_so_apaga_com_sim()
         Cesta("apagar@teste.example", {"1001", 12, 0})
+        Sql("INSERT INTO cadvendas (notafisc, cliente, codprod, qtde) VALUES ('12345678901', @p0, '1002', 1)", "apagar@teste.example")
         NaTela(
             Sub()
                 Dim catalogo = Abrir("apagar@teste.example")
                 Responder("No")
                 catalogo.btnApagarPedido.PerformClick()
-                Assert.Equal(1L, Sql("SELECT count(*) FROM cadvendas WHERE cliente = @p0", "apagar@teste.example"))
+                Assert.Equal(2L, Sql("SELECT count(*) FROM cadvendas WHERE cliente = @p0", "apagar@teste.example"))
                 Responder("Yes")
                 catalogo.btnApagarPedido.PerformClick()
-                Assert.Equal(0L, Sql("SELECT count(*) FROM cadvendas WHERE cliente = @p0", "apagar@teste.example"))
+                Assert.Equal("12345678901", Sql("SELECT group_concat(notafisc) FROM cadvendas WHERE cliente = @p0", "apagar@teste.example"))
                 Assert.Equal("Total Itens: 000", catalogo.btCestinha.Text)
             End Sub)
     End Sub
@@ -273,17 +277,18 @@ Public Class CatalogoTests
     Public Sub Enviar_manda_o_pedido_grava_o_cliente_e_recusa_sem_nome_ou_email()
         Dim email = "envio@teste.example", copia = "copia.envio@teste.example"
         Cesta(email, {"1001", 24, 0}, {"2001", 10, 0})
+        Sql("INSERT INTO cadvendas (notafisc, cliente, codprod, qtde) VALUES ('12345678901', @p0, '1002', 1)", email)
         Sql("DELETE FROM usuarios WHERE email IN (@p0, @p1)", email, copia)
         Dim pedidos = IO.Path.Combine(If(Environment.GetEnvironmentVariable("NETCATALOGO_PEDIDOS"), "/var/tmp/netcatalogo-pedidos"), "new")
         Dim antes = IO.Directory.GetFiles(pedidos)
         NaTela(
             Sub()
-                Environment.CurrentDirectory = Application.StartupPath
+                Environment.CurrentDirectory = IO.Path.GetTempPath()
                 Dim catalogo = Abrir(email, "Joana Envio", copia)
                 Responder("OK", "Entregar pela manhã")
                 Responder("Yes")
                 catalogo.btnEmail.PerformClick()
-                Assert.Equal(0L, Sql("SELECT count(*) FROM cadvendas WHERE cliente = @p0", email))
+                Assert.Equal("12345678901", Sql("SELECT group_concat(notafisc) FROM cadvendas WHERE cliente = @p0", email))
                 Assert.Equal("Total Itens: 000", catalogo.btCestinha.Text)
 
                 Responder("OK", "")

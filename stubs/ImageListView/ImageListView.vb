@@ -133,13 +133,17 @@ Public Class ImageListViewColumnCollection
     Private ReadOnly _colunas As New List(Of ImageListView.ImageListViewColumnHeader)
 
     ''' <summary>
-    ''' One column for each type: adding a type that is there already changes nothing.
+    ''' Each call adds a column, even of a type that is there already.
     ''' </summary>
     Public Sub Add(type As ColumnType)
         SyncLock _colunas
-            If Not _colunas.Any(Function(coluna) coluna.Type = type) Then
-                _colunas.Add(New ImageListView.ImageListViewColumnHeader With {.Type = type})
-            End If
+            _colunas.Add(New ImageListView.ImageListViewColumnHeader With {.Type = type})
+        End SyncLock
+    End Sub
+
+    Public Sub Clear()
+        SyncLock _colunas
+            _colunas.Clear()
         End SyncLock
     End Sub
 
