@@ -10,7 +10,7 @@ Public Class CatalogoTests
     <Fact>
     Public Sub Inicio_le_os_parametros_conta_a_cesta_e_lista_os_produtos()
         Cesta("inicio@teste.example", {"1001", 12, 0}, {"2001", 10, 0})
-        Sql("INSERT INTO cadvendas (notafisc, cliente, codprod, qtde) VALUES ('12345678901', @p0, '1002', 1)", "inicio@teste.example")
+        PedidoFechado("inicio@teste.example")
         Cesta("vazia@teste.example")
         NaTela(
             Sub()
@@ -196,7 +196,7 @@ Public Class CatalogoTests
     <Fact>
     Public Sub Apagar_pedido_so_apaga_com_sim()
         Cesta("apagar@teste.example", {"1001", 12, 0})
-        Sql("INSERT INTO cadvendas (notafisc, cliente, codprod, qtde) VALUES ('12345678901', @p0, '1002', 1)", "apagar@teste.example")
+        PedidoFechado("apagar@teste.example")
         NaTela(
             Sub()
                 Dim catalogo = Abrir("apagar@teste.example")
@@ -277,7 +277,7 @@ Public Class CatalogoTests
     Public Sub Enviar_manda_o_pedido_grava_o_cliente_e_recusa_sem_nome_ou_email()
         Dim email = "envio@teste.example", copia = "copia.envio@teste.example"
         Cesta(email, {"1001", 24, 0}, {"2001", 10, 0})
-        Sql("INSERT INTO cadvendas (notafisc, cliente, codprod, qtde) VALUES ('12345678901', @p0, '1002', 1)", email)
+        PedidoFechado(email)
         Sql("DELETE FROM usuarios WHERE email IN (@p0, @p1)", email, copia)
         Dim pedidos = IO.Path.Combine(If(Environment.GetEnvironmentVariable("NETCATALOGO_PEDIDOS"), "/var/tmp/netcatalogo-pedidos"), "new")
         Dim antes = IO.Directory.GetFiles(pedidos)

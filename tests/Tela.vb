@@ -243,6 +243,13 @@ Module Tela
     End Sub
 
     ''' <summary>
+    ''' Adds to the customer's rows an order already finalized, number 12345678901, with one line.
+    ''' </summary>
+    Public Sub PedidoFechado(email As String)
+        Sql("INSERT INTO cadvendas (notafisc, cliente, codprod, qtde) VALUES ('12345678901', @p0, '1002', 1)", email)
+    End Sub
+
+    ''' <summary>
     ''' Colour at the centre of the photo: each seeded photo has its own.
     ''' </summary>
     Public Function Centro(imagem As Image) As Color
