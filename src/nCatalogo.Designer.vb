@@ -44,7 +44,7 @@ Partial Class nCatalogo
         Me.ToolStripProgressBar1 = New System.Windows.Forms.ToolStripProgressBar()
         Me.infoStatus = New System.Windows.Forms.ToolStripStatusLabel()
         Me.ToolStripDropDownButton1 = New System.Windows.Forms.ToolStripDropDownButton()
-        Me.X600ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.X400ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.X300ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.X250ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.X200ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -307,18 +307,18 @@ Partial Class nCatalogo
         'ToolStripDropDownButton1
         '
         Me.ToolStripDropDownButton1.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.ToolStripDropDownButton1.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.X600ToolStripMenuItem, Me.X300ToolStripMenuItem, Me.X250ToolStripMenuItem, Me.X200ToolStripMenuItem, Me.X150ToolStripMenuItem})
+        Me.ToolStripDropDownButton1.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.X400ToolStripMenuItem, Me.X300ToolStripMenuItem, Me.X250ToolStripMenuItem, Me.X200ToolStripMenuItem, Me.X150ToolStripMenuItem})
         Me.ToolStripDropDownButton1.Image = CType(resources.GetObject("ToolStripDropDownButton1.Image"), System.Drawing.Image)
         Me.ToolStripDropDownButton1.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.ToolStripDropDownButton1.Name = "ToolStripDropDownButton1"
         Me.ToolStripDropDownButton1.Size = New System.Drawing.Size(29, 20)
         Me.ToolStripDropDownButton1.Text = "ToolStripDropDownButton1"
         '
-        'X600ToolStripMenuItem
+        'X400ToolStripMenuItem
         '
-        Me.X600ToolStripMenuItem.Name = "X600ToolStripMenuItem"
-        Me.X600ToolStripMenuItem.Size = New System.Drawing.Size(116, 22)
-        Me.X600ToolStripMenuItem.Text = "400x400"
+        Me.X400ToolStripMenuItem.Name = "X400ToolStripMenuItem"
+        Me.X400ToolStripMenuItem.Size = New System.Drawing.Size(116, 22)
+        Me.X400ToolStripMenuItem.Text = "400x400"
         '
         'X300ToolStripMenuItem
         '
@@ -732,7 +732,7 @@ Partial Class nCatalogo
     Friend WithEvents ToolStripProgressBar1 As ToolStripProgressBar
     Friend WithEvents infoStatus As ToolStripStatusLabel
     Friend WithEvents ToolStripDropDownButton1 As ToolStripDropDownButton
-    Friend WithEvents X600ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents X400ToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents X300ToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents X250ToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents X200ToolStripMenuItem As ToolStripMenuItem

@@ -728,7 +728,7 @@ Public Class nCatalogo
         End If
     End Sub
 
-    Private Sub X600ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles X600ToolStripMenuItem.Click
+    Private Sub X400ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles X400ToolStripMenuItem.Click
         _IconSizeWidth = 400
         _IconSizeHeight = 400
         If Not bWorker.IsBusy = True Then
