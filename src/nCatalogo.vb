@@ -612,7 +612,7 @@ Public Class nCatalogo
         Return value
     End Function
 
-    Private Sub QtdeProduto_KeyUp(sender As Object, e As KeyEventArgs) Handles QtdeProduto.KeyDown
+    Private Sub QtdeProduto_KeyDown(sender As Object, e As KeyEventArgs) Handles QtdeProduto.KeyDown
         If e.KeyCode = Keys.Enter Then
             ' An item cannot be added without an e-mail, because basket rows are keyed by it.
             If Trim(cliEmail.Text).Length = 0 Then
