@@ -3,9 +3,9 @@ Imports System.Management
 Public Class Funcoes
 
     ''' <summary>
-    ''' Returns the volume serial number of drive C: from WMI, not a network address.
+    ''' Returns the volume serial number of drive C: from WMI.
     ''' </summary>
-    Public Function MacAddress() As String
+    Public Function SerialDoDisco() As String
         Try
             Dim Disco As ManagementObject = DiscoInfo("C")
             ' Loads the WMI properties before the serial number is read.
@@ -16,12 +16,12 @@ Public Class Funcoes
         End Try
     End Function
 
-    Private Function DiscoInfo(strDrive As [String]) As ManagementObject
+    Private Function DiscoInfo(strDrive As String) As ManagementObject
         If strDrive = "" OrElse strDrive Is Nothing Then
             strDrive = "C"
         End If
         Try
-            Return New ManagementObject(Convert.ToString("Win32_LogicalDisk.DeviceID=""") & strDrive & ":""")
+            Return New ManagementObject("Win32_LogicalDisk.DeviceID=""" & strDrive & ":""")
         Catch
             Throw
         End Try

@@ -1133,7 +1133,7 @@ Public Class nCatalogo
                                                         New String() {"@USER", _user},
                                                         New String() {"@EMAIL", _email},
                                                         New String() {"@TIPO", "U"},
-                                                        New String() {"@MACID", New Funcoes().MacAddress().Trim()}
+                                                        New String() {"@MACID", New Funcoes().SerialDoDisco().Trim()}
                                                     }, 100)
         End If
 
@@ -1145,7 +1145,7 @@ Public Class nCatalogo
                 dbMain.ExecuteCmd2(sqlCliente, New Object()() {
                                                         New String() {"@EMAIL", _ccopia},
                                                         New String() {"@TIPO", "V"},
-                                                        New String() {"@MACID", New Funcoes().MacAddress().Trim()}
+                                                        New String() {"@MACID", New Funcoes().SerialDoDisco().Trim()}
                                                         }, 100)
             End If
         End If

@@ -303,7 +303,7 @@ Public Class CatalogoTests
                              Mensagens.Where(Function(m) Not m.StartsWith("Digite")))
             End Sub)
 
-        Dim serial = New Funcoes().MacAddress()
+        Dim serial = New Funcoes().SerialDoDisco()
         Assert.Matches("^[0-9A-F]{8}$", serial)
         Assert.Equal("Joana Envio|U|" & serial, Sql("SELECT concat_ws('|', usuario, tipo, macid) FROM usuarios WHERE email = @p0", email))
         Assert.Equal("V|" & serial, Sql("SELECT concat_ws('|', usuario, tipo, macid) FROM usuarios WHERE email = @p0", copia))
