@@ -349,7 +349,7 @@ Public Class Cestinha
                 ' Name/value pairs matching the @ placeholders in sSql.
                 Dim Query As Object()() = {
                                  New Object() {"@QTDE", q},
-                                 New Object() {"@TOTAL", (vrUnit * q)},
+                                 New Object() {"@TOTAL", vrTotal},
                                  New String() {"@NOTAFISC", _npedido},
                                  New String() {"@CODPROD", strCdProd},
                                  New String() {"@CLIENTE", _email}
@@ -358,7 +358,7 @@ Public Class Cestinha
                 ' On failure the old total is restored. e.Cancel keeps the editor open on the
                 ' typed value until the user corrects it or presses Esc.
                 If Not dbMain.ExecuteCmd2(sSql, Query, 900) Then
-                    Dim vrTotalAnterior As Decimal = CDec(vrUnit * oldQtde)
+                    Dim vrTotalAnterior As Decimal = vrUnit * oldQtde
                     DataGridViewProdutos.Rows(DataGridViewProdutos.CurrentRow.Index).Cells(5).Value = vrTotalAnterior
                     e.Cancel = True
                 End If

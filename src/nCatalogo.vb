@@ -365,7 +365,7 @@ Public Class nCatalogo
             Try
                 ' The typed text is upper-cased and Contains is case-sensitive. Only item text
                 ' stored in upper case can match, either in the code or in the description.
-                Me.match = Me.ImageListView1.Items.Select(Function(row) row).Where(Function(row) row.Text.Contains(Me.Busca.Text.ToUpper.Trim)).ToArray
+                Me.match = Me.ImageListView1.Items.Where(Function(row) row.Text.Contains(Me.Busca.Text.ToUpper.Trim)).ToArray
 
                 If Me.match.Length > 0 Then
                     ' Resets the F3/F4 cursor so stepping starts at the first hit of this new
@@ -392,7 +392,7 @@ Public Class nCatalogo
             If ccod <> "Todos" Then
                 ' Selects the list item whose text, "code - description", starts with the group's
                 ' first product code.
-                Dim rowsB As Manina.Windows.Forms.ImageListViewItem() = Me.ImageListView1.Items.Select(Function(row) row).Where(Function(row) row.Text.StartsWith(ccod & " - ")).ToArray
+                Dim rowsB As Manina.Windows.Forms.ImageListViewItem() = Me.ImageListView1.Items.Where(Function(row) row.Text.StartsWith(ccod & " - ")).ToArray
 
                 If rowsB.Length > 0 Then
                     Dim columna As Manina.Windows.Forms.ImageListViewItem = rowsB(0)
@@ -690,7 +690,7 @@ Public Class nCatalogo
         btnEmail.Enabled = _totitens > 0
         btnApagarPedido.Enabled = _totitens > 0
 
-        Call CType(Me.ImageListView1, Control).Focus()
+        Me.ImageListView1.Focus()
 
     End Sub
 
@@ -969,7 +969,7 @@ Public Class nCatalogo
         ' within the same second get the same name.
         Dim XMLFILENAME As String = "icatalogo_" & Strings.Format(Now(), "ddMMyyyyHHmmss") & ".xml"
 
-        Dim writer As XmlTextWriter = New XmlTextWriter((Application.StartupPath + ("\" + XMLFILENAME)), System.Text.Encoding.UTF8)
+        Dim writer As XmlTextWriter = New XmlTextWriter(Application.StartupPath & "\" & XMLFILENAME, System.Text.Encoding.UTF8)
         ' True writes standalone="yes" in the XML declaration.
         writer.WriteStartDocument(True)
         writer.Formatting = Formatting.Indented
@@ -1105,7 +1105,7 @@ Public Class nCatalogo
         If _ccopia.Length > 0 Then
             Message.To.Add(_ccopia)
         End If
-        Dim xmlAttachd As Net.Mail.Attachment = New Attachment(Application.StartupPath + ("\" + XMLFILENAME), "application/octet-stream")
+        Dim xmlAttachd As Net.Mail.Attachment = New Attachment(Application.StartupPath & "\" & XMLFILENAME, "application/octet-stream")
         Message.Attachments.Add(xmlAttachd)
         Message.Subject = cliNome.Text.Trim & " / " & XMLFILENAME
         Message.Body = "iCatalogoNet - Pedido do Cliente em ANEXO." & vbNewLine & "Cliente: " & cliNome.Text & vbNewLine & "E-Mail: " & email & vbNewLine & Produtos & vbNewLine & vbNewLine & ibox
