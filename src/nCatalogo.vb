@@ -71,7 +71,7 @@ Public Class nCatalogo
         sQuery = "SELECT count(*) AS totitens FROM cadvendas WHERE cliente = @CLIENTE and cadvendas.notafisc = '00000000000'"
         ' The cliente column holds the customer's e-mail, not a customer code. A notafisc of
         ' '00000000000' marks basket lines not yet turned into an order. LancarItem inserts
-        ' exactly this value.
+        ' exactly this value, _npedido.
         drProd = dbMain.OpenTable(conn, sQuery, New Object()() {New String() {"@CLIENTE", _email}}, 900)
         If drProd.HasRows Then
             drProd.Read()
@@ -663,7 +663,7 @@ Public Class nCatalogo
         ' blister.
         If dbMain.ExecuteCmd2(sQuery2, New Object()() {New String() {"@CODVEND", "000000"},
                                                        New String() {"@DATA", Format(Now, "yyyy/MM/dd")},
-                                                       New String() {"@NOTAFISC", "00000000000"},
+                                                       New String() {"@NOTAFISC", _npedido},
                                                        New String() {"@CLIENTE", _email},
                                                        New String() {"@CODPROD", pCOD},
                                                        New String() {"@UMEDIDA", _umed},
@@ -981,7 +981,7 @@ Public Class nCatalogo
         writer.WriteStartElement("Numero")
         ' The order number is always the pending marker. Prices, totals and dates of last purchase
         ' and payment are fixed placeholder texts, so the order carries quantities only.
-        writer.WriteString("00000000000")
+        writer.WriteString(_npedido)
         writer.WriteEndElement()
         writer.WriteStartElement("dtImpressao")
         writer.WriteString(Strings.Format(Now(), "dd/MM/yyyy"))
@@ -1010,7 +1010,7 @@ Public Class nCatalogo
         ' Dados do Cliente
         writer.WriteStartElement("Dados_Cliente")
         writer.WriteStartElement("Codigo")
-        writer.WriteString("000000")
+        writer.WriteString(_codclie)
         writer.WriteEndElement()
         writer.WriteStartElement("Cliente")
         writer.WriteString(Me.cliNome.Text.Trim)
