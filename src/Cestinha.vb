@@ -205,25 +205,25 @@ Public Class Cestinha
 
         Dim option_ As Integer = -1
 
-        'If quir/plic
+        'Com vírgula e ponto
         If ((InStr(value, ",") And InStr(value, ".")) <> 0) Then
             option_ = VBDec
-            'If vir/n/ plic
+            'Com vírgula, sem ponto
         ElseIf ((InStr(value, ",") And Not InStr(value, ".")) <> 0) Then
             option_ = VBVir
-            'If m/ virg/ plic
+            'Sem vírgula, com ponto
         ElseIf ((Not InStr(value, ",") And InStr(value, ".")) <> 0) Then
             option_ = NotDec
-            'If n/ virg/ n/ plic
+            'Sem vírgula nem ponto
         ElseIf ((Not InStr(value, ",") And Not InStr(value, ".")) <> 0) Then
             option_ = NotVir
         End If
 
         Select Case option_
             Case VBDec
-                'Apagar todos plic
+                'Apagar todos os pontos
                 value = Replace$(value, ".", "")
-                'Trocar virg pE?
+                'Trocar virg p/ ponto
                 value = Replace$(value, ",", ".")
             Case VBVir
                 'Trocar virg p/ ponto

@@ -228,11 +228,10 @@ Public Class nCatalogo
     End Sub
 
     Private Sub FotoProdutoControles()
-        ' All the putposes
         Dim btBack As Label
         Dim btFowr As Label
         Dim lbFoto As Label
-        ' Clenin All controls.
+        ' Cleans all the labels of the previous product.
         For Each c As Control In FotoProduto.Controls.Cast(Of Control).ToArray()
             If TypeOf (c) Is Label Or TypeOf (c) Is Button Then
                 c.Font.Dispose()
