@@ -229,7 +229,7 @@ Public Class nCatalogo
 
     Private Sub FotoProdutoControles()
         Dim btBack As Label
-        Dim btFowr As Label
+        Dim btForward As Label
         Dim lbFoto As Label
         ' Cleans all the labels of the previous product.
         For Each c As Control In FotoProduto.Controls.Cast(Of Control).ToArray()
@@ -305,8 +305,8 @@ Public Class nCatalogo
             .Name = "lbFoto"
             .SendToBack()
         End With
-        btFowr = New Label
-        With btFowr
+        btForward = New Label
+        With btForward
             .Size = New Size(22, 30)
             .Location = New Point(57, 2)
             .FlatStyle = FlatStyle.Flat
@@ -317,18 +317,18 @@ Public Class nCatalogo
             .Text = "4" ' chr 52
             .TextAlign = ContentAlignment.MiddleCenter
             .Visible = False
-            .Name = "btFowr"
+            .Name = "btForward"
             .Enabled = True
             .BringToFront()
             .TabIndex = 1
         End With
-        AddHandler btFowr.Click, Sub(sender As Object, e As EventArgs)
-                                     Dim ckFoward As New Label
+        AddHandler btForward.Click, Sub(sender As Object, e As EventArgs)
+                                     Dim ckForward As New Label
                                      Dim ControlFound As Boolean = False
                                      For Each c As Control In FotoProduto.Controls
                                          If TypeOf (c) Is Label Then
                                              If c.Name.Equals("lbFoto") Then
-                                                 ckFoward = c
+                                                 ckForward = c
                                                  ControlFound = True
                                                  Exit For
                                              End If
@@ -339,16 +339,16 @@ Public Class nCatalogo
                                          ' Same "n/5" parsing as the Back arrow, but stepping up
                                          ' and clamped at 5. Example: "5/5" with Forward stays
                                          ' "5/5" and reloads foto5.
-                                         Dim intFotoSelection = CInt(Strings.Left(ckFoward.Text, 1))
+                                         Dim intFotoSelection = CInt(Strings.Left(ckForward.Text, 1))
                                          intFotoSelection = intFotoSelection + 1
                                          If intFotoSelection > 5 Then
                                              intFotoSelection = 5
                                          End If
-                                         ckFoward.Text = Format(intFotoSelection, "0") & "/5"
+                                         ckForward.Text = Format(intFotoSelection, "0") & "/5"
                                          Call lerPhoto(intFotoSelection)
                                      End If
                                  End Sub
-        AddHandler btFowr.MouseEnter, Sub(sender As Object, e As EventArgs)
+        AddHandler btForward.MouseEnter, Sub(sender As Object, e As EventArgs)
                                           For Each c As Control In FotoProduto.Controls
                                               If TypeOf (c) Is Label Or TypeOf (c) Is Button Then
                                                   c.Visible = True
@@ -356,7 +356,7 @@ Public Class nCatalogo
                                               End If
                                           Next
                                       End Sub
-        FotoProduto.Controls.AddRange(New Control() {btBack, lbFoto, btFowr})
+        FotoProduto.Controls.AddRange(New Control() {btBack, lbFoto, btForward})
     End Sub
 
     Private Sub Busca_KeyUp(sender As Object, e As KeyEventArgs) Handles Busca.KeyUp

@@ -69,7 +69,7 @@ Public Class CatalogoTests
                 Selecionar(catalogo, "1003")
                 Dim seta = Function(nome As String) catalogo.FotoProduto.Controls.Cast(Of Control).Single(Function(c) c.Name = nome)
                 For i = 1 To 5
-                    Chamar(seta("btFowr"), "OnClick", EventArgs.Empty)
+                    Chamar(seta("btForward"), "OnClick", EventArgs.Empty)
                 Next
                 Assert.Equal("5/5", seta("lbFoto").Text)
                 Assert.Equal(Roxo, Centro(catalogo.FotoProduto.Image))
@@ -87,10 +87,10 @@ Public Class CatalogoTests
                 Chamar(catalogo, "FotoProduto_MouseEnter", catalogo.FotoProduto, EventArgs.Empty)
                 Cursor.Position = catalogo.FotoProduto.PointToScreen(New Point(68, 17))
                 Chamar(catalogo, "FotoProduto_MouseLeave", catalogo.FotoProduto, EventArgs.Empty)
-                Assert.True(seta("btFowr").Visible AndAlso seta("btFowr").Enabled)
+                Assert.True(seta("btForward").Visible AndAlso seta("btForward").Enabled)
                 Cursor.Position = catalogo.FotoProduto.PointToScreen(New Point(-10, 17))
                 Chamar(catalogo, "FotoProduto_MouseLeave", catalogo.FotoProduto, EventArgs.Empty)
-                Assert.False(seta("btFowr").Visible OrElse seta("btFowr").Enabled)
+                Assert.False(seta("btForward").Visible OrElse seta("btForward").Enabled)
             End Sub)
     End Sub
 
