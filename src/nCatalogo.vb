@@ -579,18 +579,18 @@ Public Class nCatalogo
     Private Function toSqlNumber(value As String) As String
         Dim nperiod As Integer
         Dim Comma As Integer
-        Dim Find As Integer
+        Dim Period As Integer
         nperiod = -1
         Comma = InStr(value, ",")
-        Find = InStr(value, ".")
-        If Comma And Find Then
+        Period = InStr(value, ".")
+        If Comma And Period Then
             nperiod = 0
-        ElseIf Comma And Not Find Then
+        ElseIf Comma And Not Period Then
             nperiod = 1
-        ElseIf Not Comma And Find Then
+        ElseIf Not Comma And Period Then
             nperiod = 2
             'EL NUMERO NO TENGA NI , NI .
-        ElseIf Not Comma And Not Find Then
+        ElseIf Not Comma And Not Period Then
             nperiod = 3
         End If
         Select Case nperiod
