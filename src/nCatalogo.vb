@@ -967,8 +967,10 @@ Public Class nCatalogo
         ' The file name carries the time down to the second as ddMMyyyyHHmmss. Two orders sent
         ' within the same second get the same name.
         Dim XMLFILENAME As String = "icatalogo_" & Strings.Format(Now(), "ddMMyyyyHHmmss") & ".xml"
+        ' Written and attached from the output folder.
+        Dim XMLPATH As String = Application.StartupPath & "\" & XMLFILENAME
 
-        Dim writer As XmlTextWriter = New XmlTextWriter(Application.StartupPath & "\" & XMLFILENAME, System.Text.Encoding.UTF8)
+        Dim writer As XmlTextWriter = New XmlTextWriter(XMLPATH, System.Text.Encoding.UTF8)
         ' True writes standalone="yes" in the XML declaration.
         writer.WriteStartDocument(True)
         writer.Formatting = Formatting.Indented
@@ -1104,7 +1106,7 @@ Public Class nCatalogo
         If _ccopia.Length > 0 Then
             Message.To.Add(_ccopia)
         End If
-        Dim xmlAttachd As Net.Mail.Attachment = New Attachment(Application.StartupPath & "\" & XMLFILENAME, "application/octet-stream")
+        Dim xmlAttachd As Net.Mail.Attachment = New Attachment(XMLPATH, "application/octet-stream")
         Message.Attachments.Add(xmlAttachd)
         Message.Subject = cliNome.Text.Trim & " / " & XMLFILENAME
         Message.Body = "iCatalogoNet - Pedido do Cliente em ANEXO." & vbNewLine & "Cliente: " & cliNome.Text & vbNewLine & "E-Mail: " & email & vbNewLine & Produtos & vbNewLine & vbNewLine & ibox
