@@ -254,9 +254,10 @@ Public Class Cestinha
                       "Exclusão") = MsgBoxResult.Yes Then
                 If dbMain.ExecuteCmd(conn, sSql, 900) Then
                     ' With MultiSelect off and full-row selection this loop removes at most the
-                    ' current row.
+                    ' current row. Its bound DataRowView is deleted, as Rows.Remove does on .NET;
+                    ' under Mono Rows.Remove left the table whole and dropped the grid's last row.
                     For Each row As DataGridViewRow In DataGridViewProdutos.SelectedRows
-                        DataGridViewProdutos.Rows.Remove(row)
+                        CType(row.DataBoundItem, DataRowView).Delete()
                     Next
                     DataGridViewProdutos.Refresh()
                     _totitens -= 1
@@ -265,6 +266,14 @@ Public Class Cestinha
                 End If
             End If
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Under Mono, Esc takes the quantity editor off the grid and leaves the focus on no control,
+    ''' so Delete got no answer; the grid takes the focus back.
+    ''' </summary>
+    Private Sub DataGridViewProdutos_ControlRemoved(sender As Object, e As ControlEventArgs) Handles DataGridViewProdutos.ControlRemoved
+        DataGridViewProdutos.Focus()
     End Sub
 
     ''' <summary>

@@ -172,7 +172,9 @@ Public Class CatalogoTests
                                       End Function
                         Responder("OK")
                         Assert.False(digitar(0, "30"))
-                        grade.CancelEdit()
+                        ' Esc gives the refused quantity up; the grid keeps the focus for Delete.
+                        GetType(DataGridView).GetMethod("ProcessDialogKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grade, {Keys.Escape})
+                        Assert.True(grade.Focused)
                         Assert.True(digitar(0, "24"))
                         Responder("OK")
                         Assert.False(digitar(1, "150"))
@@ -183,7 +185,7 @@ Public Class CatalogoTests
                         grade.CurrentCell = grade.Rows(0).Cells(0)
                         Responder("Yes")
                         Tecla(cesta, "DataGridViewProdutos_KeyUp", Keys.Delete)
-                        Assert.Equal(2, grade.Rows.Count)
+                        Assert.Equal({"1002", "9001"}, grade.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)))
                         cesta.Close()
                     End Sub)
                 Chamar(catalogo, "btCestinha_Click", catalogo.btCestinha, EventArgs.Empty)
