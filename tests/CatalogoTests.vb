@@ -173,7 +173,7 @@ Public Class CatalogoTests
                         Responder("OK")
                         Assert.False(digitar(0, "30"))
                         ' Esc gives the refused quantity up; the grid keeps the focus for Delete.
-                        GetType(DataGridView).GetMethod("ProcessDialogKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grade, {Keys.Escape})
+                        Chamar(grade, "ProcessDialogKey", Keys.Escape)
                         Assert.True(grade.Focused)
                         Assert.True(digitar(0, "24"))
                         Responder("OK")
